@@ -66,7 +66,7 @@ Public Class Administrator
     End Sub
 
     Public Function IsVistaOrHigher() As Boolean
-        Return (Environment.OSVersion.Version.Major < 6)
+        Return (Environment.OSVersion.Version.Major >= 6)
     End Function
 
     ''' <summary>
