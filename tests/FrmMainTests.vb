@@ -55,10 +55,6 @@ Public Class FrmMainTests
             Assert.Equal(expected, Registry.LocalMachine.OpenSubKey("SOFTWARE\\Wow6432Node\\Bethesda Softworks\\Skyrim").GetValue("Installed Path"))
 
             Assert.True(RunStep(form, "AppendLauncherVariables"))
-            Dim ini As New ElderScrollsVSkyrimInstallerFix.IniFile
-            ini.Load(userIni, False)
-            Assert.Equal({"General", "Display", "Launcher"}, ini.Sections.Select(Function(s) s.GetName))
-            Assert.Equal({"iSize W", "iSize H"}, ini.GetSection("Display").Keys.Select(Function(k) k.GetName))
             Assert.Equal({"[General]", "sLanguage=ENGLISH", "", "[Display]", "iSize W=1280", "iSize H=720", "", "[Launcher]", "bEnableFileSelection=1", ""}, File.ReadAllLines(userIni))
         End Using
     End Sub
