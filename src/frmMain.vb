@@ -14,7 +14,7 @@ Public Class frmMain
         Dim success As Boolean = False
         Try
             Dim k As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(path, True)
-            k.CreateSubKey(key)
+            k.CreateSubKey(key).Close()
             k.Close()
             success = True
         Catch ex As Exception
@@ -45,17 +45,17 @@ Public Class frmMain
             End If
 
 
-            ' Each call overwrites success, so only the last CreateSubValue result is returned.
+            ' Only the two CreateSubValue results count: success is True when both values are written.
             success = CreateSubKey("SOFTWARE", "Bethesda Softworks")
             success = CreateSubKey("SOFTWARE\\Bethesda Softworks", "Skyrim")
-            success = CreateSubValue("SOFTWARE\\Bethesda Softworks\\Skyrim", "Installed Path", path)
+            Dim mainValueSuccess As Boolean = CreateSubValue("SOFTWARE\\Bethesda Softworks\\Skyrim", "Installed Path", path)
 
             ' The same keys are repeated under Wow6432Node, the view that 32-bit processes on
             ' 64-bit Windows are redirected to.
             success = CreateSubKey("SOFTWARE", "Wow6432Node")
             success = CreateSubKey("SOFTWARE\\Wow6432Node", "Bethesda Softworks")
             success = CreateSubKey("SOFTWARE\\Wow6432Node\\Bethesda Softworks", "Skyrim")
-            success = CreateSubValue("SOFTWARE\\Wow6432Node\\Bethesda Softworks\\Skyrim", "Installed Path", path)
+            success = CreateSubValue("SOFTWARE\\Wow6432Node\\Bethesda Softworks\\Skyrim", "Installed Path", path) And mainValueSuccess
 
 
         Catch ex As Exception
@@ -77,9 +77,10 @@ Public Class frmMain
             Dim sourcePath As String = txtInstallationPath.Text & "\Skyrim\SkyrimPrefs.ini"
             Dim appDir As String = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\Skyrim"
 
-            ' File.Copy below does not overwrite, so an existing prefs file is removed first. The
-            ' local application data Skyrim folder is cleared only in this case.
-            If IO.File.Exists(destinationPath) Then
+            ' File.Copy below does not overwrite, so an existing prefs file is removed first when
+            ' there is a source to replace it. The local application data Skyrim folder is cleared
+            ' only in this case.
+            If IO.File.Exists(destinationPath) And IO.File.Exists(sourcePath) Then
                 IO.File.Delete(destinationPath)
                 If IO.Directory.Exists(appDir) Then
                     IO.Directory.Delete(appDir, True)
@@ -91,9 +92,9 @@ Public Class frmMain
             End If
 
 
-            ' The destination was deleted above if present, so its existence here means the copy
-            ' just happened. A missing source leads to the error message.
-            If IO.File.Exists(destinationPath) Then
+            ' With a source, the destination was deleted above if present, so its existence here
+            ' means the copy just happened. A missing source leads to the error message.
+            If IO.File.Exists(sourcePath) And IO.File.Exists(destinationPath) Then
                 copyOk = True
             Else
                 MsgBox("Failed to copy the source INI file (" & sourcePath & ") to the destination INI file (" & destinationPath & "). Make sure you have administrator rights when running this program!", vbCritical, "Error!")

@@ -79,4 +79,20 @@ Public Class FrmMainTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FolderWithoutSourceKeepsUserCopyAndAppData()
+        Using form As frmMain = NewShownForm(), closer As New Timer With {.Interval = 200}
+            form.Controls("txtInstallationPath").Text = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+            Directory.CreateDirectory(appDir)
+            Directory.CreateDirectory(userIni.Replace("\SkyrimPrefs.ini", ""))
+            File.WriteAllLines(userIni, {"[Old]", "sKept=1"})
+            ' Closes the step's error message box.
+            AddHandler closer.Tick, Sub() Application.OpenForms.Cast(Of Form).Last().Close()
+            closer.Start()
+            Assert.False(RunStep(form, "AppendLauncherVariables"))
+            Assert.Equal({"[Old]", "sKept=1"}, File.ReadAllLines(userIni))
+            Assert.True(Directory.Exists(appDir))
+        End Using
+    End Sub
+
 End Class
