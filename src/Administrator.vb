@@ -98,7 +98,7 @@ Public Class Administrator
         proc.FileName = path
         proc.Verb = "runas"
         Try
-            Dim p As Process = Process.Start(proc)
+            Process.Start(proc)
         Catch ex As Exception
             ' The user refused to allow privileges elevation.
             ' Do nothing

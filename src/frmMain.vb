@@ -134,8 +134,6 @@ Public Class frmMain
                     End If
                 End If
 
-                Dim launcherSectionFromFile As IniFile.IniSection
-                launcherSectionFromFile = ini.GetSection("Launcher")
                 ' The value is forced to 1 whatever it was before.
                 ini.SetKeyValue("Launcher", "bEnableFileSelection", "1")
 
