@@ -47,15 +47,15 @@ Public Class frmMain
 
             ' Only the two CreateSubValue results count: success is True when both values are written.
             success = CreateSubKey("SOFTWARE", "Bethesda Softworks")
-            success = CreateSubKey("SOFTWARE\\Bethesda Softworks", "Skyrim")
-            Dim mainValueSuccess As Boolean = CreateSubValue("SOFTWARE\\Bethesda Softworks\\Skyrim", "Installed Path", path)
+            success = CreateSubKey("SOFTWARE\Bethesda Softworks", "Skyrim")
+            Dim mainValueSuccess As Boolean = CreateSubValue("SOFTWARE\Bethesda Softworks\Skyrim", "Installed Path", path)
 
             ' The same keys are repeated under Wow6432Node, the view that 32-bit processes on
             ' 64-bit Windows are redirected to.
             success = CreateSubKey("SOFTWARE", "Wow6432Node")
-            success = CreateSubKey("SOFTWARE\\Wow6432Node", "Bethesda Softworks")
-            success = CreateSubKey("SOFTWARE\\Wow6432Node\\Bethesda Softworks", "Skyrim")
-            success = CreateSubValue("SOFTWARE\\Wow6432Node\\Bethesda Softworks\\Skyrim", "Installed Path", path) And mainValueSuccess
+            success = CreateSubKey("SOFTWARE\Wow6432Node", "Bethesda Softworks")
+            success = CreateSubKey("SOFTWARE\Wow6432Node\Bethesda Softworks", "Skyrim")
+            success = CreateSubValue("SOFTWARE\Wow6432Node\Bethesda Softworks\Skyrim", "Installed Path", path) And mainValueSuccess
 
 
         Catch ex As Exception

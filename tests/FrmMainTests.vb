@@ -51,8 +51,8 @@ Public Class FrmMainTests
         Using form As frmMain = FormForGameFolder("[General]", "sLanguage=ENGLISH", "[Display]", "iSize W=1280", "iSize H=720")
             Assert.True(RunStep(form, "GenerateRegistryEntries"))
             Dim expected As String = form.Controls("txtInstallationPath").Text & "\"
-            Assert.Equal(expected, Registry.LocalMachine.OpenSubKey("SOFTWARE\\Bethesda Softworks\\Skyrim").GetValue("Installed Path"))
-            Assert.Equal(expected, Registry.LocalMachine.OpenSubKey("SOFTWARE\\Wow6432Node\\Bethesda Softworks\\Skyrim").GetValue("Installed Path"))
+            Assert.Equal(expected, Registry.LocalMachine.OpenSubKey("SOFTWARE\Bethesda Softworks\Skyrim").GetValue("Installed Path"))
+            Assert.Equal(expected, Registry.LocalMachine.OpenSubKey("SOFTWARE\Wow6432Node\Bethesda Softworks\Skyrim").GetValue("Installed Path"))
 
             Assert.True(RunStep(form, "AppendLauncherVariables"))
             Assert.Equal({"[General]", "sLanguage=ENGLISH", "", "[Display]", "iSize W=1280", "iSize H=720", "", "[Launcher]", "bEnableFileSelection=1", ""}, File.ReadAllLines(userIni))
