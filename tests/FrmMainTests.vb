@@ -1,7 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-Imports Microsoft.Win32
-
 ' Runs with HOME pointed at a scratch folder (the README's test command), so My Documents and
 ' local application data are scratch folders too.
 Public Class FrmMainTests
